@@ -42,6 +42,7 @@ Public Class Form1
         rtb.Text = ""
         PocetRadku = 0
         radky.Clear()
+        sloupce.Clear()
         dr = Nothing
         dt = Nothing
         dt = New DataTable("LDIFdata")
@@ -171,8 +172,8 @@ posun:      i += 1
         For i = 0 To radky.Count - 1
             ' data line
             text = radky(i)
-            ' comment - pass
-            If text.StartsWith("#") Then GoTo posun
+            ' comment or blank line (entry separator) - pass
+            If text.StartsWith("#") Or text = "" Then GoTo posun
             ' pos ":"
             pozice = text.IndexOf(":")
             If pozice > 0 Then
