@@ -108,20 +108,20 @@ Public Class Form1
         End With
         stavpanel.Items(0).Text = Msg(3)
         For Each text In radky
-            ' comment pass
-            If text.StartsWith("#") Then GoTo posun
+            ' comment pass; a line starting with a space continues the value above it
+            If text.StartsWith("#") Or text.StartsWith(" ") Then GoTo posun
             pozice = text.IndexOf(":")
             If pozice > 0 Then
                 'Title = Value
                 radek = text.Split(":")
-                ' Two parts are "name: value". Three parts are "name:: value" or a value holding
-                ' one colon. Both fall through to register the name.
+                ' Two parts are "name: value". Three or more parts are "name:: value" or a value
+                ' holding colons. Both fall through to register the name.
                 Select Case radek.Length
                     Case 0, 1
                         ' other can exclude
                         GoTo posun
                     Case 2
-                    Case 3
+                    Case Is > 2
                     Case Else
                         GoTo posun
                 End Select
@@ -143,6 +143,7 @@ posun:      i += 1
             dt.Columns.Add(prom)
         Next
         pb.Visible = False
+        ctecka.Close()
     End Sub
 
     ''' <summary>
@@ -172,15 +173,15 @@ posun:      i += 1
         For i = 0 To radky.Count - 1
             ' data line
             text = radky(i)
-            ' comment or blank line (entry separator) - pass
-            If text.StartsWith("#") Or text = "" Then GoTo posun
+            ' comment, blank line (entry separator) or a continuation of a skipped line - pass
+            If text.StartsWith("#") Or text = "" Or text.StartsWith(" ") Then GoTo posun
             ' pos ":"
             pozice = text.IndexOf(":")
             If pozice > 0 Then
                 radek = text.Split(":")
                 slouc.Promenna = radek(0).Trim
             Else
-                radek(1) = text
+                radek = New String() {text}
             End If
             ' split
             Select Case radek.Length
@@ -190,6 +191,11 @@ posun:      i += 1
                     ' "dn:"
                     slouc.Hodnota = radek(1).Trim
                     slouc.Base64 = False
+                    ' value in more lines? Each continuation drops its leading space.
+                    Do While i < radky.Count - 1 AndAlso radky(i + 1).ToString.StartsWith(" ")
+                        i += 1
+                        slouc.Hodnota &= radky(i).ToString.Substring(1)
+                    Loop
                     If radek(0).ToLower <> "version" Then PridejData(slouc)
                 Case Is > 2
                     ' strip ":"
@@ -207,7 +213,7 @@ posun:      i += 1
                         text = radky(i)
                         If radky(i).ToString.StartsWith(" ") Then
                             flag = False
-                            slouc.Hodnota &= text
+                            slouc.Hodnota &= text.Substring(1)
                         Else
                             flag = True
                         End If
@@ -268,9 +274,9 @@ posun:
                 For i = 0 To dr.ItemArray.Length - 1
                     ' due to \0 at end
                     dr(i) = dr(i).ToString
-                    ' Removes the separator added after the last value, so "a|b|" becomes "a|b".
-                    ' Cells of one character keep it.
-                    If dr(i).Length > 1 Then dr(i) = dr(i).Substring(0, dr(i).ToString.Length - 1)
+                    ' Removes the separator added after the last value, so "a|b|" becomes "a|b"
+                    ' and an empty value's "|" becomes "".
+                    If dr(i).Length > 0 Then dr(i) = dr(i).Substring(0, dr(i).ToString.Length - 1)
                 Next
                 dt.Rows.Add(dr)
             End If

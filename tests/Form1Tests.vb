@@ -120,6 +120,11 @@ Public Class Form1Tests
                 Load(f, "dn: cn=Cyd" & vbLf & "sn: Cyd" & vbLf)
                 Assert.Equal(New String() {"dn", "sn"}, Columns(f))
 
+                Load(f, "-" & vbLf & "dn: cn=Dee,o=x" & vbLf & "labeledURI: http://h:80/lo" & vbLf & " ng" & vbLf &
+                     "description: one t" & vbLf & " wo: three" & vbLf & "mail: d@x" & vbLf & "-" & vbLf & "note:" & vbLf)
+                Assert.Equal(New String() {"dn", "labeledURI", "description", "mail", "note"}, Columns(f))
+                Assert.Equal(New String() {"cn=Dee,o=x", "http://h:80/long", "one two: three", "d@x", ""}, Cells(f).Single())
+
                 f.CheckBox1.Checked = False
                 Assert.False(f.CheckBox2.Enabled)
                 Assert.False(f.CheckBox2.Checked)
