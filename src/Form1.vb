@@ -8,7 +8,7 @@ Public Class Form1
     Private radky As New ArrayList
     Private PocetRadku As Integer = 0
     Private sloupce As New ArrayList
-    Private dt As DataTable
+    Private dt As New DataTable("LDIFdata")
     Private dr As DataRow
     ' run task?
     Dim running As Boolean = False
@@ -323,6 +323,9 @@ posun:
                     zapisovac.Close()
                 Case ".xml"
                     dt.WriteXml(.FileName)
+                Case Else
+                    ' neither csv nor xml: nothing is written
+                    Exit Sub
             End Select
             ' stav
             stavpanel.Items(0).Text = Msg(2) & uloz.FileName

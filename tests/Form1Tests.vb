@@ -147,6 +147,10 @@ Public Class Form1Tests
     Public Sub SaveWritesCsvAndXml()
         WithForm(
             Sub(f)
+                Dim empty As String = TempFile(".csv")
+                Answering(Choose(empty), AddressOf f.Button2.PerformClick)
+                Assert.Equal("Saved to " & empty, Status(f))
+
                 Load(f, Sample)
                 Dim csv As String = TempFile(".csv")
                 Answering(Choose(csv), AddressOf f.Button2.PerformClick)
