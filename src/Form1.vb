@@ -44,16 +44,13 @@ Public Class Form1
         radky.Clear()
         sloupce.Clear()
         dr = Nothing
-        dt = Nothing
         dt = New DataTable("LDIFdata")
 
         Dim ctecka As StreamReader = Nothing
-        Dim text As String
         Dim pocet, i As Integer
         ' go
         Try
             ctecka = New StreamReader(TextBox1.Text)
-            text = ""
             ' read
             While Not ctecka.EndOfStream
                 radky.Add(ctecka.ReadLine)

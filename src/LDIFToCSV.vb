@@ -33,7 +33,7 @@ Module LDIFToCSV
             Get
                 ' Only the first value is returned, and a missing dn gives an empty string.
                 If datProperties.ContainsKey("dn") Then
-                    Return DirectCast(datProperties("dn"), LDIFAttribute).alstAttributeValues(0).ToString
+                    Return datProperties("dn").alstAttributeValues(0).ToString
                 Else
                     Return ""
                 End If
